@@ -240,7 +240,7 @@ Public Class NetcaddyOffline
             report.Items.Clear()
             waitBox.Visible = True
             For Each f As String In Directory.GetFiles(typeFolderPath, "*.xsl")
-                report.Items.Add(New ListItem(f.Replace(typeFolderPath, "").Replace(".xsl", "").Replace("\", ""), f.Replace(typeFolderPath, "").Replace("\", "")))
+                report.Items.Add(New ListItem(Path.GetFileNameWithoutExtension(f), Path.GetFileName(f)))
             Next
             If report.Items.Count > 0 Then
                 report.SelectedIndex = 0
@@ -591,6 +591,9 @@ Public Class NetcaddyOffline
 
     Private Sub getRosterXML(ByVal thisType As String)
         currentAction("Retrieving Roster...")
+        For Each types As ListItem In type.Items
+            Directory.CreateDirectory(Backups.TrimEnd("\") & "\" & types.Value)
+        Next
 
         Dim xmlFile As String = typeFolderPath.TrimEnd("\") & "\" & "roster.xml"
 

@@ -83,16 +83,16 @@ Public Class Settings
 
                     'Move current directories
                     For Each directory As String In IO.Directory.GetDirectories(lastSaveBackupLocation)
-                        ' Both sides are lowercased so Replace matches regardless of case.
+                        ' Each folder keeps its name under the new path.
                         ' Example: old "C:\Old", new "D:\New", folder "C:\Old\Golf" gives
-                        ' "d:\new\golf".
-                        Dim newDIR As String = LCase(directory).Replace(LCase(lastSaveBackupLocation), LCase(backups.Text))
+                        ' "D:\New\Golf".
+                        Dim newDIR As String = backups.Text.TrimEnd("\") & "\" & IO.Path.GetFileName(directory)
                         IO.Directory.Move(directory, newDIR)
                     Next
 
                     'Move current files
                     For Each file As String In IO.Directory.GetFiles(lastSaveBackupLocation)
-                        IO.File.Move(file, backups.Text.TrimEnd("\") & "\" & file.Substring(file.LastIndexOf("\")))
+                        IO.File.Move(file, backups.Text.TrimEnd("\") & "\" & IO.Path.GetFileName(file))
                     Next
 
                     'Delete old directory
