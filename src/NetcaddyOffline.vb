@@ -231,8 +231,6 @@ Public Class NetcaddyOffline
 
 
     Private Sub type_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles type.SelectedIndexChanged
-        dashBack()
-
         typeFolderPath = Backups.TrimEnd("\") & "\" & type.SelectedItem.value
         If Not Directory.Exists(typeFolderPath) Then
             Directory.CreateDirectory(typeFolderPath)
@@ -315,6 +313,8 @@ Public Class NetcaddyOffline
                 End Select
                 RaiseEvent loadDashEvent()
         End Select
+        ' Last, so that the dashboard reads the new module's list, not the one before.
+        dashBack()
     End Sub
 
 

@@ -74,9 +74,7 @@ Public Class SiteJobsTests
             Assert.Contains("/a_master/net/netcaddy/adminside/teesheetadmin/dashboard.aspx?token=", page.Text)
             Assert.Contains("User: clubadmin", page.Text)
 
-            Click(Ctl(Of Button)(form, "backup"))
             Ctl(Of ComboBox)(form, "type").SelectedIndex = 1
-            Click(Ctl(Of Button)(form, "dashBoard"))
             Ctl(Of ComboBox)(form, "reservationType").SelectedIndex = 1
             Assert.True(PumpUntil(Function() page.Text.Contains("Class: 12")), page.Text)
             Assert.Contains("Reservations dashboard", page.Text)
