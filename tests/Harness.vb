@@ -35,7 +35,7 @@ Public Module Harness
                     End SyncLock
                 End Sub
             process.BeginOutputReadLine()
-            PumpUntil(Function() Requests().Count > 0 OrElse Log.Count > 0, 20000)
+            PumpUntil(Function() Log.Count > 0, 20000)
         End Sub
 
         Public ReadOnly Property Url As String
@@ -99,6 +99,18 @@ Public Module Harness
     Public Function Setting(ByVal file As String, ByVal key As String) As String
         Dim node As XElement = XDocument.Load(file).Root.Element(key)
         Return If(node Is Nothing, Nothing, node.Value)
+    End Function
+
+    ''' <summary>Starts the built program as its own process, as a user or a schedule starts it.</summary>
+    Public Function StartProgram(Optional ByVal arguments As String = "") As Process
+        Return Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Bin, "NetcaddyOffline.exe") & """ " & arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+    End Function
+
+    ''' <summary>Whether the program ends by itself within the wait; a run that does not is ended here.</summary>
+    Public Function Ends(ByVal program As Process, Optional ByVal ms As Integer = 60000) As Boolean
+        If program.WaitForExit(ms) Then Return True
+        program.Kill()
+        Return False
     End Function
 
     ''' <summary>Opens the main window as the start does; its Load runs the start-up. Each test is a run of its

@@ -125,16 +125,14 @@ Public Class SiteJobsTests
         Using site As New SiteStandIn
             Dim backups As String = NewFolder()
             Configure(site, backups, "reservations", "-1")
-            Dim auto As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Bin, "NetcaddyOffline.exe") & """ /AUTO") With {.UseShellExecute = False})
-            Assert.True(auto.WaitForExit(60000))
+            Assert.True(Ends(StartProgram("/AUTO")))
             Assert.Equal(8, Files(backups).Length)
             Assert.Contains("reservations/" & today.AddDays(1).ToString("yyyyMMdd") & ".xml", Files(backups))
             Assert.DoesNotContain(site.Requests(), Function(r) r.Contains("AutoUpdate"))
 
             ' A login error ends the scheduled run too, and clears the stored password.
             Dim file As String = Configure(site, NewFolder(), "password", "wrong")
-            auto = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Bin, "NetcaddyOffline.exe") & """ /AUTO") With {.UseShellExecute = False})
-            Assert.True(auto.WaitForExit(60000))
+            Assert.True(Ends(StartProgram("/AUTO")))
             Assert.Equal("", Setting(file, "password"))
         End Using
     End Sub

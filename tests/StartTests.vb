@@ -2,6 +2,7 @@ Imports System.IO
 Imports Xunit
 
 Public Class StartTests
+
     <Fact>
     Public Sub TokensRoundTripAndStayUrlSafe()
         Dim crypt As New Global.NetcaddyOffline.tripleDES
@@ -28,6 +29,17 @@ Public Class StartTests
             Finally
                 Finish(form)
             End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OnlyOneInstanceRuns()
+        Using site As New SiteStandIn
+            Configure(site, NewFolder())
+            Dim first As Process = StartProgram()
+            Assert.True(PumpUntil(Function() site.Requests().Any(Function(r) r.Contains("AutoUpdate")), 30000))
+            Assert.True(Ends(StartProgram()))
+            Assert.False(Ends(first, 0))
         End Using
     End Sub
 End Class
