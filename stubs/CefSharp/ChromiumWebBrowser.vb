@@ -22,12 +22,8 @@ Namespace CefSharp.WinForms
             Dim client As New WebClient
             AddHandler client.DownloadStringCompleted,
                 Sub(sender, e)
-                    If url <> address Then
-                    ElseIf e.Error Is Nothing Then
-                        page.Text = url & vbCrLf & vbCrLf & e.Result
-                    Else
-                        page.Text = url & vbCrLf & vbCrLf & e.Error.Message
-                    End If
+                    ' Only the page last asked for is shown.
+                    If url = address Then page.Text = url & vbCrLf & vbCrLf & If(e.Error Is Nothing, e.Result, e.Error.Message)
                     client.Dispose()
                 End Sub
             client.DownloadStringAsync(New Uri(url))

@@ -39,7 +39,7 @@ Module Site
         Dim path As String = request.Url.AbsolutePath.ToLower()
         Dim query = request.QueryString
         If path.Contains("/autoupdate/autoupdate") Then
-            Return "Netcaddy Pro,Brinodor,Windows,Setup,Full install,Release," & "NetcaddyPro:" & site.GetAttribute("version")
+            Return "Netcaddy Pro,Brinodor,Windows,Setup,Full install,Release,NetcaddyPro:" & site.GetAttribute("version")
         End If
         If Not path.EndsWith("/backupxml/delivery.aspx") AndAlso Not path.EndsWith("/dashboard.aspx") Then
             Return "<html><body><h1>Page " & HttpUtility.HtmlEncode(request.Url.AbsolutePath) & "</h1></body></html>"
@@ -48,17 +48,12 @@ Module Site
         Dim moduleName As String = "Golf"
         If path.Contains("/resourcebookingmgr/") Then moduleName = "Reservations"
         If path.Contains("/diningbookingmgr/") Then moduleName = "Dining"
-        Dim courses As New List(Of String)
-        For Each course As XmlElement In site.SelectNodes("course")
-            courses.Add(course.GetAttribute("id") & "~~" & course.GetAttribute("name"))
-        Next
+        If query("req") IsNot Nothing AndAlso query("siteid") <> site.GetAttribute("id") Then Return ""
         Select Case LCase(query("req"))
             Case "enabledmodules"
-                If query("siteid") <> site.GetAttribute("id") OrElse site(LCase(moduleName)) Is Nothing Then Return ""
-                Return site(LCase(moduleName)).InnerText
+                Return If(site(LCase(moduleName)) Is Nothing, "", site(LCase(moduleName)).InnerText)
             Case "getcourses"
-                If query("siteid") <> site.GetAttribute("id") Then Return ""
-                Return String.Join("::", courses)
+                Return String.Join("::", site.SelectNodes("course").Cast(Of XmlElement)().Select(Function(c) c.GetAttribute("id") & "~~" & c.GetAttribute("name")))
         End Select
 
         Dim token = HttpUtility.ParseQueryString(New tripleDES().Decrypt(query("token")))
