@@ -91,6 +91,7 @@ Public Class NetcaddyOffline
         Try
             If Not instanceExists Then
                 Me.Close()
+                Exit Sub
             End If
         Catch
             Me.Close()
@@ -102,6 +103,7 @@ Public Class NetcaddyOffline
         InitializeApplicationSettings()
         If checkForUpdates() Then
             Me.Close()
+            Exit Sub
         ElseIf InStr(UCase(scheduled()), "/AUTO") > 0 Then
             Auto = True
             runUserID = userID
@@ -110,6 +112,7 @@ Public Class NetcaddyOffline
             getLists()
             getLatestBackups()
             Me.Close()
+            Exit Sub
         End If
 
         If ReqLogin Then
@@ -359,6 +362,8 @@ Public Class NetcaddyOffline
                 End If
                 Dim strmReader As New StreamReader(xmlFile)
                 Dim xmlRead As String = strmReader.ReadToEnd
+                strmReader.Close()
+                strmReader = Nothing
                 If Not report.SelectedItem Is Nothing Then
                     xmlRead = xmlRead.Replace("Default.xsl", report.SelectedItem.value)
                     If File.Exists(typeFolderPath.TrimEnd("\") & "\" & report.SelectedItem.value) Then File.Copy(typeFolderPath.TrimEnd("\") & "\" & report.SelectedItem.value, tempFiles.TrimEnd("\") & "\" & report.SelectedItem.value, True)
@@ -367,8 +372,6 @@ Public Class NetcaddyOffline
                     If File.Exists(typeFolderPath.TrimEnd("\") & "\Default.xsl") Then File.Copy(typeFolderPath.TrimEnd("\") & "\Default.xsl", tempFiles.TrimEnd("\") & "\" & "Default.xsl", True)
                     If File.Exists(typeFolderPath.TrimEnd("\") & "\roster.xml") Then File.Copy(typeFolderPath.TrimEnd("\") & "\roster.xml", tempFiles.TrimEnd("\") & "\" & "roster.xml", True)
                 End If
-                strmReader.Close()
-                strmReader = Nothing
 
                 Dim strmwrite2 As New StreamWriter(tempFiles.TrimEnd("\") & "\viewFile.xml", False)
                 strmwrite2.Write(xmlRead)
@@ -500,6 +503,7 @@ Public Class NetcaddyOffline
                             If POSHeaderFormat.IndexOf("##COURSEID##") > 0 Or POSHeaderFormat.IndexOf("##COURSENAME##") > 0 Then
                                 Dim courses As String() = Split(courseList, "::")
                                 For Each course In courses
+                                    If InStr(course, "~~") = 0 Then Continue For
                                     getPOSHeader(dt.AddDays(c), "Golf", 0, Split(course, "~~")(0).TrimEnd(Chr(10)).TrimEnd(Chr(13)), Split(course, "~~")(1).TrimEnd(Chr(10)).TrimEnd(Chr(13)))
                                 Next
                             Else
@@ -510,6 +514,7 @@ Public Class NetcaddyOffline
                             If POSDetailFormat.IndexOf("##COURSEID##") > 0 Or POSDetailFormat.IndexOf("##COURSENAME##") > 0 Then
                                 Dim courses As String() = Split(courseList, "::")
                                 For Each course In courses
+                                    If InStr(course, "~~") = 0 Then Continue For
                                     getPOSDetail(dt.AddDays(c), "Golf", 0, Split(course, "~~")(0).TrimEnd(Chr(10)).TrimEnd(Chr(13)), Split(course, "~~")(1).TrimEnd(Chr(10)).TrimEnd(Chr(13)))
                                 Next
                             Else
@@ -531,7 +536,7 @@ Public Class NetcaddyOffline
                         For Each module1 As String In Split(diningModulesStr, ",")
                             Try
                                 Dim module2 As String() = Split(module1, ":")
-                                If enablePOSHeader Then getPOSHeader(dt.AddDays(c), module2(0), module2(1))
+                                If enablePOSHeader Then getPOSHeader(dt.AddDays(c), "Dining", module2(1))
                             Catch
                             End Try
                         Next
@@ -544,6 +549,7 @@ Public Class NetcaddyOffline
                             If customExportFormat.IndexOf("##RESOURCETYPEID##") > 0 Or customExportFormat.IndexOf("##RESOURCETYPENAME##") > 0 Then
                                 Dim courses As String() = Split(courseList, "::")
                                 For Each course In courses
+                                    If InStr(course, "~~") = 0 Then Continue For
                                     getCustomExport(dt.AddDays(c), "Golf", 0, Split(course, "~~")(0).TrimEnd(Chr(10)).TrimEnd(Chr(13)), Split(course, "~~")(1).TrimEnd(Chr(10)).TrimEnd(Chr(13)))
                                 Next
                             Else
@@ -584,7 +590,12 @@ Public Class NetcaddyOffline
 
         If LCase(dashBackSelected) = "backup" And Not Auto And alowTimerRefresh AndAlso Not type.SelectedItem Is Nothing Then
             getXMLFIle(datePicker.Value, type.SelectedItem.value)
-            loadXML()
+            ' The timer runs this on a worker thread; the viewer is loaded on the window's thread. A
+            ' window closed meanwhile has no thread to run it.
+            Try
+                Invoke(New MethodInvoker(AddressOf loadXML))
+            Catch
+            End Try
         End If
 
     End Sub
@@ -938,7 +949,10 @@ Public Class NetcaddyOffline
                     bkgndWebClient.Proxy = proxy
                 End If
             End If
-            returnStr = bkgndWebClient.DownloadString(url)
+            ' The backup worker and the window share the client, which takes one download at a time.
+            SyncLock bkgndWebClient
+                returnStr = bkgndWebClient.DownloadString(url)
+            End SyncLock
         Catch ex As Exception
         End Try
 
@@ -1176,6 +1190,10 @@ Public Class NetcaddyOffline
 
     Public Sub currentAction(ByVal txt As String)
         Try
+            If InvokeRequired Then
+                Invoke(New Action(Of String)(AddressOf currentAction), txt)
+                Exit Sub
+            End If
             status.Text = txt & ""
             Me.Refresh()
         Catch
@@ -1266,7 +1284,7 @@ Public Class NetcaddyOffline
             node = xmlS.CreateNode(XmlNodeType.Element, RegistryKeyName, "")
             node.InnerText = rv
             xmlS.SelectSingleNode("settings").AppendChild(node)
-            xmlS.Save(My.Application.Info.DirectoryPath & "\settings.xml")
+            xmlS.Save(xmlPath & "\settings.xml")
         Else
             rv = node.InnerText
         End If
@@ -1305,8 +1323,8 @@ Public Class NetcaddyOffline
                 Primary = ReadRegistry("Primary")
                 ReqLogin = ReadRegistry("ReqLogin")
             Catch ex As Exception
-                WriteRegItem("Primary", -1)
-                WriteRegItem("ReqLogin", 0)
+                WriteRegDefault("Primary", -1)
+                WriteRegDefault("ReqLogin", 0)
                 Primary = ReadRegistry("Primary")
                 ReqLogin = ReadRegistry("ReqLogin")
             End Try
@@ -1317,10 +1335,10 @@ Public Class NetcaddyOffline
                 enablePOSDetail = ReadRegistry("enablePOSDetail")
                 POSDetailFormat = ReadRegistry("POSDetailFormat")
             Catch ex As Exception
-                WriteRegItem("enablePOSHeader", 0)
-                WriteRegItem("POSHeaderFormat", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData).TrimEnd("\") & "\Brinodor\NetcaddyPro\Backup_Archive\NetcaddyPOS\##RES_TYPE##\MBT##MM####DD##A.CLB")
-                WriteRegItem("enablePOSDetail", 0)
-                WriteRegItem("POSDetailFormat", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData).TrimEnd("\") & "\Brinodor\NetcaddyPro\Backup_Archive\NetcaddyPOS\##RES_TYPE##\MBD##MM####DD##A.CLB")
+                WriteRegDefault("enablePOSHeader", 0)
+                WriteRegDefault("POSHeaderFormat", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData).TrimEnd("\") & "\Brinodor\NetcaddyPro\Backup_Archive\NetcaddyPOS\##RES_TYPE##\MBT##MM####DD##A.CLB")
+                WriteRegDefault("enablePOSDetail", 0)
+                WriteRegDefault("POSDetailFormat", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData).TrimEnd("\") & "\Brinodor\NetcaddyPro\Backup_Archive\NetcaddyPOS\##RES_TYPE##\MBD##MM####DD##A.CLB")
                 InitializeApplicationSettings()
             End Try
 
@@ -1329,9 +1347,9 @@ Public Class NetcaddyOffline
                 customExportFormat = ReadRegistry("CustomExportFormat")
                 customExportType = ReadRegistry("CustomExportType")
             Catch ex As Exception
-                WriteRegItem("enableCustomExport", 0)
-                WriteRegItem("CustomExportFormat", Directory.GetCurrentDirectory & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
-                WriteRegItem("CustomExportType", "")
+                WriteRegDefault("enableCustomExport", 0)
+                WriteRegDefault("CustomExportFormat", Directory.GetCurrentDirectory & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
+                WriteRegDefault("CustomExportType", "")
                 InitializeApplicationSettings()
             End Try
 
@@ -1377,29 +1395,36 @@ Public Class NetcaddyOffline
         Catch ex As Exception
             Dim backupsDir As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData).TrimEnd("\") & "\Brinodor\NetcaddyPro\Backup_Archive\"
             Directory.CreateDirectory(backupsDir)
-            WriteRegItem("Backups", backupsDir)
-            WriteRegItem("URL", "http://www.brinodor.example")
-            WriteRegItem("siteid", "0")
-            WriteRegItem("facid", "0")
-            WriteRegItem("golf", "0")
-            WriteRegItem("reservations", "0")
-            WriteRegItem("dining", "0")
-            WriteRegItem("Primary", -1)
-            WriteRegItem("ReqLogin", 0)
-            WriteRegItem("WebKitEnabled", -1)
-            WriteRegItem("enablePOSHeader", 0)
-            WriteRegItem("POSHeaderFormat", Directory.GetCurrentDirectory & "\NetcaddyPOS\MBT##MM####DD##A.CLB")
-            WriteRegItem("enablePOSDetail", 0)
-            WriteRegItem("POSDetailFormat", Directory.GetCurrentDirectory & "\NetcaddyPOS\MBD##MM####DD##A.CLB")
-            WriteRegItem("enableCustomExport", 0)
-            WriteRegItem("CustomExportFormat", Directory.GetCurrentDirectory & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
-            WriteRegItem("CustomExportType", "")
+            WriteRegDefault("Backups", backupsDir)
+            WriteRegDefault("URL", "http://www.brinodor.example")
+            WriteRegDefault("siteid", "0")
+            WriteRegDefault("facid", "0")
+            WriteRegDefault("golf", "0")
+            WriteRegDefault("reservations", "0")
+            WriteRegDefault("dining", "0")
+            WriteRegDefault("Primary", -1)
+            WriteRegDefault("ReqLogin", 0)
+            WriteRegDefault("WebKitEnabled", -1)
+            WriteRegDefault("enablePOSHeader", 0)
+            WriteRegDefault("POSHeaderFormat", Directory.GetCurrentDirectory & "\NetcaddyPOS\MBT##MM####DD##A.CLB")
+            WriteRegDefault("enablePOSDetail", 0)
+            WriteRegDefault("POSDetailFormat", Directory.GetCurrentDirectory & "\NetcaddyPOS\MBD##MM####DD##A.CLB")
+            WriteRegDefault("enableCustomExport", 0)
+            WriteRegDefault("CustomExportFormat", Directory.GetCurrentDirectory & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
+            WriteRegDefault("CustomExportType", "")
             RaiseEvent loadSettingsEvent()
         End Try
 
         tempFiles = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData).TrimEnd("\") & "\Brinodor\NetcaddyPro\temp\"
         If Not Directory.Exists(tempFiles) Then Directory.CreateDirectory(tempFiles)
 
+    End Sub
+
+    ' Writes the default only where the key is empty, or where a key whose default is a number (a
+    ' switch or a count) holds neither a number nor True or False, so the values on file stay.
+    Private Sub WriteRegDefault(ByVal Name As String, ByVal Value As String)
+        Dim current As String = ReadRegistry(Name)
+        If current = "" OrElse (IsNumeric(Value) AndAlso Not IsNumeric(current) AndAlso Not Boolean.TryParse(current, Nothing)) Then WriteRegItem(Name, Value)
     End Sub
 
     Private Sub WriteRegItem(ByVal Name As String, ByVal Value As String)
@@ -1558,6 +1583,8 @@ Public Class NetcaddyOffline
         g.FillRectangle(lg1, lg1area)
         g.FillRectangle(lg2, lg2area)
         g.FillRectangle(lg2, lg2wideArea)
+        lg1.Dispose()
+        lg2.Dispose()
 
     End Sub
 

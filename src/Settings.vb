@@ -46,12 +46,11 @@ Public Class Settings
 
     Private Sub Browse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Browse.Click 'When the browse option is clicked
         fbd.Description = "Select the directory where your backups will be stored." 'Set the title
-        ' The folder is created first so the dialog opens on an existing path. backups.Text must
-        ' be a valid path.
-        If IO.Directory.Exists(backups.Text) = False Then 'If the directory does not exist
-            IO.Directory.CreateDirectory(backups.Text) 'Create it
+        ' The dialog opens on the typed path only where that folder exists. Nothing is created
+        ' here; saving creates the folder.
+        If IO.Directory.Exists(backups.Text) Then 'If the directory exists
+            fbd.SelectedPath = backups.Text 'Set the browse folder to the currently set backup path
         End If
-        fbd.SelectedPath = backups.Text 'Set the browse folder to the currently set backup path
         If fbd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then 'If they select ok
             backups.Text = fbd.SelectedPath 'Set the path to the backup path
         End If
@@ -164,13 +163,13 @@ Public Class Settings
         Dim rv As String = ""
         ' A missing key comes back as an empty string, and CBool("") throws. Those throws are what
         ' send InitializeApplicationSettings into its catch blocks that seed defaults. The new
-        ' empty element is saved next to the executable, not to the AppData file read above.
+        ' empty element is saved to the AppData file read above.
         Dim node As XmlNode = doc.SelectSingleNode("settings/" & RegistryKeyName)
         If node Is Nothing Then
             node = doc.CreateNode(XmlNodeType.Element, RegistryKeyName, "")
             node.InnerText = rv
             doc.SelectSingleNode("settings").AppendChild(node)
-            doc.Save(My.Application.Info.DirectoryPath & "\settings.xml")
+            doc.Save(path & "\settings.xml")
         Else
             rv = node.InnerText
         End If
@@ -227,11 +226,11 @@ Public Class Settings
 
             Catch ex As Exception
                 'Attempt to write POS download settings, if it fails then there is nto a write permission issue and we cannnot retain settings
-                WriteRegItem("enablePOSHeader", 0)
-                WriteRegItem("POSHeaderFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBT##MM####DD##A.CLB")
-                WriteRegItem("enablePOSDetail", 0)
-                WriteRegItem("POSDetailFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBD##MM####DD##A.CLB")
-
+                WriteRegDefault("enablePOSHeader", 0)
+                WriteRegDefault("POSHeaderFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBT##MM####DD##A.CLB")
+                WriteRegDefault("enablePOSDetail", 0)
+                WriteRegDefault("POSDetailFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBD##MM####DD##A.CLB")
+                InitializeApplicationSettings()
             End Try
 
             'Try to load custom export settings
@@ -242,9 +241,9 @@ Public Class Settings
                 txtCustExportType.Text = ReadRegistry("CustomExportType")
 
             Catch ex As Exception
-                WriteRegItem("enableCustomExport", CStr(0))
-                WriteRegItem("CustomExportFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
-                WriteRegItem("CustomExportType", "")
+                WriteRegDefault("enableCustomExport", CStr(0))
+                WriteRegDefault("CustomExportFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
+                WriteRegDefault("CustomExportType", "")
                 ' The rerun reloads the controls from the values just written. It relies on every
                 ' read parsing on the second pass.
                 InitializeApplicationSettings()
@@ -283,33 +282,42 @@ Public Class Settings
             End Try
 
         Catch ex As Exception
-            ' Reaching this branch means one of the unguarded reads above failed. Every listed key
-            ' is then reset to its default, including URL, login and site IDs already on file,
-            ' before the method runs again.
+            ' Reaching this branch means one of the unguarded reads above failed. Each listed key
+            ' that is missing or does not parse is then set to its default, and the URL, login and
+            ' site IDs already on file stay, before the method runs again.
             Dim backupLoc As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData).TrimEnd("\") & "\Brinodor\NetcaddyPro\Backup_Archive\"
             IO.Directory.CreateDirectory(backupLoc)
-            WriteRegItem("Backups", backupLoc)
-            WriteRegItem("URL", "http://www.brinodor.com")
-            WriteRegItem("userID", "webID")
-            WriteRegItem("password", "pass")
-            WriteRegItem("siteid", "0")
-            WriteRegItem("facid", "0")
-            WriteRegItem("golf", "0")
-            WriteRegItem("reservations", "0")
-            WriteRegItem("dining", "0")
-            WriteRegItem("IPVerify", CStr(-1))
-            WriteRegItem("Primary", CStr(-1))
-            WriteRegItem("ReqLogin", CStr(0))
-            WriteRegItem("enablePOSHeader", CStr(0))
-            WriteRegItem("POSHeaderFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBT##MM####DD##A.CLB")
-            WriteRegItem("enablePOSDetail", CStr(0))
-            WriteRegItem("POSDetailFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBD##MM####DD##A.CLB")
-            WriteRegItem("enableCustomExport", CStr(0))
-            WriteRegItem("CustomExportFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
-            WriteRegItem("CustomExportType", "")
+            WriteRegDefault("Backups", backupLoc)
+            WriteRegDefault("URL", "http://www.brinodor.com")
+            WriteRegDefault("userID", "webID")
+            WriteRegDefault("password", "pass")
+            WriteRegDefault("siteid", "0")
+            WriteRegDefault("facid", "0")
+            WriteRegDefault("golf", "0")
+            WriteRegDefault("reservations", "0")
+            WriteRegDefault("dining", "0")
+            WriteRegDefault("IPVerify", CStr(-1))
+            WriteRegDefault("Primary", CStr(-1))
+            WriteRegDefault("ReqLogin", CStr(0))
+            WriteRegDefault("enablePOSHeader", CStr(0))
+            WriteRegDefault("POSHeaderFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBT##MM####DD##A.CLB")
+            WriteRegDefault("enablePOSDetail", CStr(0))
+            WriteRegDefault("POSDetailFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBD##MM####DD##A.CLB")
+            WriteRegDefault("enableCustomExport", CStr(0))
+            WriteRegDefault("CustomExportFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
+            WriteRegDefault("CustomExportType", "")
             InitializeApplicationSettings()
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes the default only where the key is empty, or where a key whose default is a number (a
+    ''' switch or a count) holds neither a number nor True or False, so the values on file stay.
+    ''' </summary>
+    Private Sub WriteRegDefault(ByVal Name As String, ByVal Value As String)
+        Dim current As String = ReadRegistry(Name)
+        If current = "" OrElse (IsNumeric(Value) AndAlso Not IsNumeric(current) AndAlso Not Boolean.TryParse(current, Nothing)) Then WriteRegItem(Name, Value)
     End Sub
 
     ''' <summary>

@@ -18,13 +18,14 @@ Public Module Harness
         Public ReadOnly Log As New List(Of String)
         Private ReadOnly process As Process
 
-        Public Sub New(Optional ByVal version As String = "2.1.8")
+        Public Sub New(Optional ByVal version As String = "2.1.8", Optional ByVal courses As Boolean = True)
             Dim probe As New TcpListener(IPAddress.Loopback, 0)
             probe.Start()
             Port = CType(probe.LocalEndpoint, IPEndPoint).Port
             probe.Stop()
             Dim data As XDocument = XDocument.Load(Path.Combine(Bin, "site.xml"))
             data.Root.SetAttributeValue("version", version)
+            If Not courses Then data.Root.Elements("course").Remove()
             Dim dataFile As String = Path.Combine(NewFolder(), "site.xml")
             data.Save(dataFile)
             process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Bin, "Site.exe") & """ " & Port & " """ & dataFile & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})

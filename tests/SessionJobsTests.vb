@@ -23,10 +23,13 @@ Public Class SessionJobsTests
                                      Ctl(Of TextBox)(dialog, "txtPOSHeader").Enabled, Ctl(Of TextBox)(dialog, "txtPOSDetail").Enabled})
                     Click(Ctl(Of CheckBox)(dialog, "chkPOSDetail"))
                     loaded.Add(Ctl(Of TextBox)(dialog, "txtPOSDetail").Enabled)
-                    Ctl(Of TextBox)(dialog, "backups").Text = newBackups
+                    ' The path box is cleared, and the folder is made and chosen in the dialog.
+                    Ctl(Of TextBox)(dialog, "backups").Text = ""
                     Using New Watch("DialogForm",
                         Sub(folders)
                             browsed.Add(folders.Text)
+                            Directory.CreateDirectory(newBackups)
+                            Ctl(Of FolderBrowserDialog)(dialog, "fbd").SelectedPath = newBackups
                             folders.DialogResult = DialogResult.OK
                         End Sub)
                         Click(Ctl(Of Button)(dialog, "Browse"))
@@ -49,7 +52,10 @@ Public Class SessionJobsTests
             Assert.Equal({"golf/" & today & ".xml", "golf/roster.xml", "notes.txt"}, Files(newBackups))
             Assert.Equal(newBackups, Field(form, "Backups"))
 
-            ' Cancel closes without writing.
+            ' Cancel closes without writing, also on a file of an older version that lacks the login switch.
+            Dim older As XDocument = XDocument.Load(file)
+            older.Root.Element("ReqLogin").Remove()
+            older.Save(file)
             Using New Watch("Settings",
                 Sub(dialog)
                     Ctl(Of TextBox)(dialog, "url").Text = "http://elsewhere.example"

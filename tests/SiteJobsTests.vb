@@ -86,26 +86,37 @@ Public Class SiteJobsTests
     Public Sub BackgroundBackupFetchesEveryModuleDayAndFile()
         Using site As New SiteStandIn
             Dim backups As String = NewFolder()
-            Configure(site, backups, "reservations", "-1", "enablePOSHeader", "-1", "enablePOSDetail", "-1", "enableCustomExport", "-1",
+            Configure(site, backups, "reservations", "-1", "dining", "-1", "enablePOSHeader", "-1", "enablePOSDetail", "-1", "enableCustomExport", "-1",
                       "POSHeaderFormat", backups & "\POS\##RES_TYPE##\H##COURSEID##_##COURSENAME##_##MM####DD####YY##.CLB",
                       "CustomExportFormat", backups & "\Export\##RES_TYPE##\##EXPORTTYPE##_##RESOURCETYPEID##_##RESOURCETYPENAME##_##YYYY####MM####DD##.TXT")
             Dim form = StartMainForm()
             ViewerLoaded(form)
-            Run(Ctl(Of Timer)(form, "backupTimer"), "OnTick", EventArgs.Empty)
-            Dim backup As Threading.Thread = Field(form, "getXMLThread")
-            Assert.True(PumpUntil(Function() Not backup.IsAlive, 60000))
+            ' As under a debugger on Windows: a control touched off the window's thread throws.
+            Control.CheckForIllegalCrossThreadCalls = True
+            Dim shown As New List(Of String)
+            AddHandler Ctl(Of Label)(form, "status").TextChanged, Sub(status, e) shown.Add(CType(status, Label).Text)
+            Try
+                Run(Ctl(Of Timer)(form, "backupTimer"), "OnTick", EventArgs.Empty)
+                Dim backup As Threading.Thread = Field(form, "getXMLThread")
+                Assert.True(PumpUntil(Function() Not backup.IsAlive, 60000))
+                Assert.Contains(shown, Function(text) text.StartsWith("Updated: "))
+            Finally
+                Control.CheckForIllegalCrossThreadCalls = False
+            End Try
 
             Dim expected As New List(Of String)
             For Each day As Date In {today.AddDays(-1), today, today.AddDays(1)}
                 expected.Add("golf/" & day.ToString("yyyyMMdd") & ".xml")
                 expected.Add("reservations/" & day.ToString("yyyyMMdd") & ".xml")
+                expected.Add("dining/" & day.ToString("yyyyMMdd") & ".xml")
+                expected.Add("export/main_dining_room/main_dining_room_21_main_dining_room_" & day.ToString("yyyyMMdd") & ".txt")
                 expected.Add("export/golf/golf_1_north course_" & day.ToString("yyyyMMdd") & ".txt")
                 expected.Add("export/golf/golf_2_south course_" & day.ToString("yyyyMMdd") & ".txt")
                 expected.Add("export/tennis_courts/tennis_courts_11_tennis_courts_" & day.ToString("yyyyMMdd") & ".txt")
                 expected.Add("export/squash_courts/squash_courts_12_squash_courts_" & day.ToString("yyyyMMdd") & ".txt")
             Next
             Dim yesterday As Date = today.AddDays(-1)
-            expected.AddRange({"golf/roster.xml", "reservations/roster.xml",
+            expected.AddRange({"golf/roster.xml", "reservations/roster.xml", "dining/roster.xml", "pos/dining/h0__" & yesterday.ToString("MMddyy") & ".clb",
                                "pos/golf/h1_north course_" & yesterday.ToString("MMddyy") & ".clb",
                                "pos/golf/h2_south course_" & yesterday.ToString("MMddyy") & ".clb",
                                "pos/tennis_courts/h0__" & yesterday.ToString("MMddyy") & ".clb",
@@ -116,6 +127,7 @@ Public Class SiteJobsTests
             Assert.Equal(expected.OrderBy(Function(f) f), Files(backups))
             Assert.StartsWith("Headers," & yesterday.ToString("MM/dd/yyyy") & ",Golf,,2,", System.IO.File.ReadAllText(Path.Combine(backups, "POS", "Golf", "H2_South Course_" & yesterday.ToString("MMddyy") & ".CLB")))
             Assert.StartsWith("Details," & yesterday.ToString("MM/dd/yyyy") & ",Reservations,11,", System.IO.File.ReadAllText(Path.Combine(backups, "POS", "Tennis_Courts", "D" & yesterday.ToString("MMdd") & ".CLB")))
+            Assert.StartsWith("Headers," & yesterday.ToString("MM/dd/yyyy") & ",Dining,,", System.IO.File.ReadAllText(Path.Combine(backups, "POS", "Dining", "H0__" & yesterday.ToString("MMddyy") & ".CLB")))
             Finish(form)
         End Using
     End Sub
@@ -134,6 +146,14 @@ Public Class SiteJobsTests
             Dim file As String = Configure(site, NewFolder(), "password", "wrong")
             Assert.True(Ends(StartProgram("/AUTO")))
             Assert.Equal("", Setting(file, "password"))
+        End Using
+
+        ' No course list: a POS format that names the course gets no file, and the run goes on to the exports.
+        Using site As New SiteStandIn(courses:=False)
+            Dim backups As String = NewFolder()
+            Configure(site, backups, "enablePOSHeader", "-1", "POSHeaderFormat", backups & "\H##COURSEID##.CLB", "enableCustomExport", "-1")
+            Assert.True(Ends(StartProgram("/AUTO")))
+            Assert.Contains("export/golf/golf_" & today.ToString("MMdd") & ".txt", Files(backups))
         End Using
     End Sub
 

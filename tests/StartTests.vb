@@ -30,6 +30,15 @@ Public Class StartTests
                 Finish(form)
             End Try
         End Using
+
+        ' A file of an older version lacks a switch: only what is missing is seeded, into the same file.
+        Using site As New SiteStandIn
+            file = Configure(site, NewFolder(), "dining", Nothing, "ImportTodayPOS", Nothing)
+            Using Messages(shown)
+                Finish(StartMainForm())
+            End Using
+            Assert.Equal({site.Url, "1234", "0", ""}, {"URL", "siteid", "dining", "ImportTodayPOS"}.Select(Function(key) Setting(file, key)))
+        End Using
     End Sub
 
     <Fact>
