@@ -64,7 +64,7 @@ Public Class NetcaddyOffline
     Private WorkOffline As Boolean
     Private IPVerify As Boolean
     Private ImportTodayPOS As Integer
-    Private alowTimerRefresh As Boolean = True
+    Private allowTimerRefresh As Boolean = True
     Private useWebkit As Boolean = True
     Private pwWarningShown As Boolean = False
     Private bkgndWebClient As WebClient = Nothing
@@ -353,7 +353,7 @@ Public Class NetcaddyOffline
                 waitBox.Visible = True
                 waitBox.Refresh()
                 Dim xmlFile As String = typeFolderPath.TrimEnd("\") & "\" & formatStrDate(CDate(datePicker.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))) & ".xml"
-                If Not System.IO.File.Exists(xmlFile) AndAlso Not getXMLFIle(datePicker.Value, type.SelectedItem.value) Then
+                If Not System.IO.File.Exists(xmlFile) AndAlso Not getXMLFile(datePicker.Value, type.SelectedItem.value) Then
                     Dim strmWriter As New StreamWriter(xmlFile, False)
                     strmWriter.Write("<?xml version=" & ControlChars.Quote & "1.0" & ControlChars.Quote & " encoding=" & ControlChars.Quote & "utf-8" & ControlChars.Quote & " ?><?xml-stylesheet type=" & ControlChars.Quote & "text/xsl" & ControlChars.Quote & " href=" & ControlChars.Quote & "Default.xsl" & ControlChars.Quote & " ?><Netcaddy></Netcaddy>")
                     strmWriter.Close()
@@ -408,17 +408,17 @@ Public Class NetcaddyOffline
             End Select
 
 
-            Dim bSetVsblty As Boolean = False
-            If dashBackSelected = "dashboard" Then bSetVsblty = True 'only tries to set when launching 1st time. Not each refresh.
+            Dim bSetVisibility As Boolean = False
+            If dashBackSelected = "dashboard" Then bSetVisibility = True 'only tries to set when launching 1st time. Not each refresh.
 
             If useWebkit Then
-                If bSetVsblty = True Then
+                If bSetVisibility = True Then
                     xmlViewer.Visible = False
                     dashboardBrowser.Visible = True
                 End If
                 dashboardBrowser.Load(dashUrl)
             Else
-                If bSetVsblty = True Then
+                If bSetVisibility = True Then
                     xmlViewer.Visible = True
                     dashboardBrowser.Visible = False
                 End If
@@ -478,13 +478,13 @@ Public Class NetcaddyOffline
                 currentAction("Retrieving...")
                 For c As Integer = (-1 * futureDays) To futureDays
                     If golf Then
-                        getXMLFIle(dt.AddDays(c), "Golf")
+                        getXMLFile(dt.AddDays(c), "Golf")
                     End If
                     If reservations Then
-                        getXMLFIle(dt.AddDays(c), "Reservations")
+                        getXMLFile(dt.AddDays(c), "Reservations")
                     End If
                     If dining Then
-                        getXMLFIle(dt.AddDays(c), "Dining")
+                        getXMLFile(dt.AddDays(c), "Dining")
                     End If
                 Next
 
@@ -588,8 +588,8 @@ Public Class NetcaddyOffline
 
         backupTimer.Enabled = True
 
-        If LCase(dashBackSelected) = "backup" And Not Auto And alowTimerRefresh AndAlso Not type.SelectedItem Is Nothing Then
-            getXMLFIle(datePicker.Value, type.SelectedItem.value)
+        If LCase(dashBackSelected) = "backup" And Not Auto And allowTimerRefresh AndAlso Not type.SelectedItem Is Nothing Then
+            getXMLFile(datePicker.Value, type.SelectedItem.value)
             ' The timer runs this on a worker thread; the viewer is loaded on the window's thread. A
             ' window closed meanwhile has no thread to run it.
             Try
@@ -609,10 +609,10 @@ Public Class NetcaddyOffline
         Dim xmlFile As String = typeFolderPath.TrimEnd("\") & "\" & "roster.xml"
 
         Dim myFileInfo As New FileInfo(xmlFile)
-        Dim bFileNotExit As Boolean = Not myFileInfo.Exists
-        Dim dtLastAccessedFile As DateTime = myFileInfo.LastWriteTime
+        Dim bFileNotExist As Boolean = Not myFileInfo.Exists
+        Dim dtLastWritten As DateTime = myFileInfo.LastWriteTime
         Dim dtCurrent As DateTime = System.DateTime.Now
-        If bFileNotExit Or DateTime.Compare(dtLastAccessedFile, dtCurrent.AddDays(-1)) < 0 And InStr(UCase(scheduled()), "/AUTO") >= 0 Then
+        If bFileNotExist Or DateTime.Compare(dtLastWritten, dtCurrent.AddDays(-1)) < 0 And InStr(UCase(scheduled()), "/AUTO") >= 0 Then
             Dim strmWriter As StreamWriter = Nothing
             Try
                 Dim payload As String = "siteid=" & siteid & "&rosterXML=true&id=" & runUserID & "&pw=" & runPassword & "&ip=" & myIPAddress() & "&ts=" & System.DateTime.Now.ToFileTimeUtc
@@ -687,7 +687,7 @@ Public Class NetcaddyOffline
 
     End Function
 
-    Private Function getXMLFIle(ByVal dt As Date, ByVal thisType As String) As Boolean
+    Private Function getXMLFile(ByVal dt As Date, ByVal thisType As String) As Boolean
         If WorkOffline Then Return False
         currentAction("Retrieving...")
         Dim strmWriter As StreamWriter = Nothing
@@ -1484,7 +1484,7 @@ Public Class NetcaddyOffline
     Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.MouseClick
         Select Case dashBackSelected
             Case "backup"
-                getXMLFIle(datePicker.Value, type.SelectedItem.value)
+                getXMLFile(datePicker.Value, type.SelectedItem.value)
                 RaiseEvent loadXMLEvent()
             Case "dashboard"
                 RaiseEvent loadDashEvent()
@@ -1591,9 +1591,9 @@ Public Class NetcaddyOffline
     Private Sub NetcaddyOffline_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Refresh()
         If Me.WindowState = FormWindowState.Minimized Then
-            alowTimerRefresh = False
+            allowTimerRefresh = False
         Else
-            alowTimerRefresh = True
+            allowTimerRefresh = True
         End If
     End Sub
 End Class
