@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.StreamReader
 Imports System.Net
 Imports System.Threading
 Imports System.Text
