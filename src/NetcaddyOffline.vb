@@ -172,10 +172,10 @@ Public Class NetcaddyOffline
             reservationType.Items.Clear()
             If Trim(reservationsModulesStr) <> "" Then
                 Dim modules As String() = Split(reservationsModulesStr, ",")
-                For Each module1 As String In modules
+                For Each moduleEntry As String In modules
                     Try
-                        Dim module2 As String() = Split(module1, ":")
-                        reservationType.Items.Add(New ListItem(module2(0), module2(1)))
+                        Dim moduleFields As String() = Split(moduleEntry, ":")
+                        reservationType.Items.Add(New ListItem(moduleFields(0), moduleFields(1)))
                     Catch
                     End Try
                 Next
@@ -208,10 +208,10 @@ Public Class NetcaddyOffline
                 reservationType.Items.Clear()
                 If Trim(diningModulesStr) <> "" Then
                     Dim modules As String() = Split(diningModulesStr, ",")
-                    For Each module1 As String In modules
+                    For Each moduleEntry As String In modules
                         Try
-                            Dim module2 As String() = Split(module1, ":")
-                            reservationType.Items.Add(New ListItem(module2(0), module2(1)))
+                            Dim moduleFields As String() = Split(moduleEntry, ":")
+                            reservationType.Items.Add(New ListItem(moduleFields(0), moduleFields(1)))
                         Catch
                         End Try
                     Next
@@ -257,10 +257,10 @@ Public Class NetcaddyOffline
                         reservationType.Items.Clear()
                         If Trim(reservationsModulesStr).Length > 0 Then
                             Dim modules As String() = Split(reservationsModulesStr, ",")
-                            For Each module1 As String In modules
+                            For Each moduleEntry As String In modules
                                 Try
-                                    Dim module2 As String() = Split(module1, ":")
-                                    reservationType.Items.Add(New ListItem(module2(0), module2(1)))
+                                    Dim moduleFields As String() = Split(moduleEntry, ":")
+                                    reservationType.Items.Add(New ListItem(moduleFields(0), moduleFields(1)))
                                 Catch
                                 End Try
                             Next
@@ -271,10 +271,10 @@ Public Class NetcaddyOffline
                         reservationType.Items.Clear()
                         If Trim(diningModulesStr).Length > 0 Then
                             Dim modules As String() = Split(diningModulesStr, ",")
-                            For Each module1 As String In modules
+                            For Each moduleEntry As String In modules
                                 Try
-                                    Dim module2 As String() = Split(module1, ":")
-                                    reservationType.Items.Add(New ListItem(module2(0), module2(1)))
+                                    Dim moduleFields As String() = Split(moduleEntry, ":")
+                                    reservationType.Items.Add(New ListItem(moduleFields(0), moduleFields(1)))
                                 Catch
                                 End Try
                             Next
@@ -291,10 +291,10 @@ Public Class NetcaddyOffline
                         Select Case LCase(type.SelectedItem.value)
                             Case "reservations"
                                 reservationType.Items.Clear()
-                                For Each module1 As String In Split(reservationsModulesStr, ",")
+                                For Each moduleEntry As String In Split(reservationsModulesStr, ",")
                                     Try
-                                        Dim module2 As String() = Split(module1, ":")
-                                        reservationType.Items.Add(New ListItem(module2(0), module2(1)))
+                                        Dim moduleFields As String() = Split(moduleEntry, ":")
+                                        reservationType.Items.Add(New ListItem(moduleFields(0), moduleFields(1)))
                                     Catch
                                     End Try
                                 Next
@@ -302,10 +302,10 @@ Public Class NetcaddyOffline
                                 reservationType.SelectedIndex = 0
                             Case Else
                                 reservationType.Items.Clear()
-                                For Each module1 As String In Split(diningModulesStr, ",")
+                                For Each moduleEntry As String In Split(diningModulesStr, ",")
                                     Try
-                                        Dim module2 As String() = Split(module1, ":")
-                                        reservationType.Items.Add(New ListItem(module2(0), module2(1)))
+                                        Dim moduleFields As String() = Split(moduleEntry, ":")
+                                        reservationType.Items.Add(New ListItem(moduleFields(0), moduleFields(1)))
                                     Catch
                                     End Try
                                 Next
@@ -522,20 +522,20 @@ Public Class NetcaddyOffline
                         End If
                     End If
                     If reservations Then
-                        For Each module1 As String In Split(reservationsModulesStr, ",")
+                        For Each moduleEntry As String In Split(reservationsModulesStr, ",")
                             Try
-                                Dim module2 As String() = Split(module1, ":")
-                                If enablePOSHeader Then getPOSHeader(dt.AddDays(c), module2(0), module2(1))
-                                If enablePOSDetail Then getPOSDetail(dt.AddDays(c), module2(0), module2(1))
+                                Dim moduleFields As String() = Split(moduleEntry, ":")
+                                If enablePOSHeader Then getPOSHeader(dt.AddDays(c), moduleFields(0), moduleFields(1))
+                                If enablePOSDetail Then getPOSDetail(dt.AddDays(c), moduleFields(0), moduleFields(1))
                             Catch
                             End Try
                         Next
                     End If
                     If dining Then
-                        For Each module1 As String In Split(diningModulesStr, ",")
+                        For Each moduleEntry As String In Split(diningModulesStr, ",")
                             Try
-                                Dim module2 As String() = Split(module1, ":")
-                                If enablePOSHeader Then getPOSHeader(dt.AddDays(c), "Dining", module2(1))
+                                Dim moduleFields As String() = Split(moduleEntry, ":")
+                                If enablePOSHeader Then getPOSHeader(dt.AddDays(c), "Dining", moduleFields(1))
                             Catch
                             End Try
                         Next
@@ -558,10 +558,10 @@ Public Class NetcaddyOffline
                     End If
                     If reservations Then
                         If enableCustExport Then
-                            For Each module1 As String In Split(reservationsModulesStr, ",")
+                            For Each moduleEntry As String In Split(reservationsModulesStr, ",")
                                 Try
-                                    Dim module2 As String() = Split(module1, ":")
-                                    getCustomExport(dt.AddDays(c), module2(0), module2(1))
+                                    Dim moduleFields As String() = Split(moduleEntry, ":")
+                                    getCustomExport(dt.AddDays(c), moduleFields(0), moduleFields(1))
                                 Catch
                                 End Try
                             Next
@@ -569,10 +569,10 @@ Public Class NetcaddyOffline
                     End If
                     If dining Then
                         If enableCustExport Then
-                            For Each module1 As String In Split(diningModulesStr, ",")
+                            For Each moduleEntry As String In Split(diningModulesStr, ",")
                                 Try
-                                    Dim module2 As String() = Split(module1, ":")
-                                    getCustomExport(dt.AddDays(c), module2(0), module2(1))
+                                    Dim moduleFields As String() = Split(moduleEntry, ":")
+                                    getCustomExport(dt.AddDays(c), moduleFields(0), moduleFields(1))
                                 Catch
                                 End Try
                             Next
