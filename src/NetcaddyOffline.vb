@@ -1091,23 +1091,23 @@ Public Class NetcaddyOffline
     Private Sub receiveUpdate(ByVal updatepath As String)
         currentAction("Receiving Updates...")
         Try
-            Dim garbage$ = updatepath & "tmp"
+            Dim savedCopy$ = updatepath & "tmp"
             If IO.File.Exists(updatepath) Then
-                IO.File.Copy(updatepath, garbage, True)
+                IO.File.Copy(updatepath, savedCopy, True)
                 IO.File.Delete(updatepath)
             End If
 
             ftpMeDownPassive(updatepath)
 
             If Not IO.File.Exists(updatepath) Then
-                IO.File.Copy(garbage, updatepath, True)
-                IO.File.Delete(garbage)
+                IO.File.Copy(savedCopy, updatepath, True)
+                IO.File.Delete(savedCopy)
                 Throw New Exception("Update Failed")
             End If
             Dim myFInfo As New IO.FileInfo(updatepath)
             If myFInfo.Length < 5 Then
-                IO.File.Copy(garbage, updatepath, True)
-                IO.File.Delete(garbage)
+                IO.File.Copy(savedCopy, updatepath, True)
+                IO.File.Delete(savedCopy)
                 Throw New Exception("Update Failed")
             Else
                 currentAction("Update Complete.")
