@@ -975,23 +975,10 @@ Public Class NetcaddyOffline
     End Function
 
     Private Function checkForUpdates()
-        Dim Value As String = ""
-
-        If Value = "" Then Value = "1"
-        If InStr(UCase(scheduled()), "/AUTO") > 0 Then Value = ""
-
         Try
-            If Value = "1" Then
-                Dim newVersion As Boolean = False
+            If InStr(UCase(scheduled()), "/AUTO") = 0 Then
                 Try
-
                     If newVersionAvailable() Then
-                        newVersion = True
-                    Else
-                        newVersion = False
-                    End If
-
-                    If newVersion = True Then
                         If MessageBox.Show("A new version of Netcaddy Pro is now available. Would you like to upgrade to the latest version of Netcaddy Pro?", "Upgrade Netcaddy Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                             System.Diagnostics.Process.Start("https://docs.brinodor.example/wiki/spaces/OF/pages/3473681/Netcaddy+Pro+Installation+and+Usage+-+Tee+Times")
                         End If
@@ -1011,19 +998,12 @@ Public Class NetcaddyOffline
     End Function
 
     Private Function newVersionAvailable() As Boolean
-        Dim isnewVersionAvailable = False
-
         GetUpdateUrl()
         Dim versionText As String() = getPage(updateUrl, "").Split(",")
         Dim newAppVersion As Integer = CInt(versionText(6).Split(":")(1).Substring(0, 1))
         Dim currVersion As Integer = CInt(My.Application.Info.Version.ToString.Substring(0, 1))
 
-        If newAppVersion > currVersion Then
-            isnewVersionAvailable = True
-            Return True
-        Else
-            Return isnewVersionAvailable
-        End If
+        Return newAppVersion > currVersion
 
     End Function
 
@@ -1558,7 +1538,6 @@ Public Class NetcaddyOffline
             Catch ex As Exception
             End Try
         End If
-        getXMLThread = Nothing
         getXMLThread = New Thread(AddressOf getLatestBackups)
         getXMLThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         getXMLThread.Start()
