@@ -351,7 +351,7 @@ Public Class NetcaddyOffline
             If Not waitBox.Visible Then
                 waitBox.Visible = True
                 waitBox.Refresh()
-                Dim xmlFile As String = typeFolderPath.TrimEnd("\") & "\" & formatStrDate(CDate(datePicker.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))) & ".xml"
+                Dim xmlFile As String = typeFolderPath.TrimEnd("\") & "\" & formatStrDate(datePicker.Value) & ".xml"
                 If Not System.IO.File.Exists(xmlFile) AndAlso Not getXMLFile(datePicker.Value, type.SelectedItem.value) Then
                     Dim strmWriter As New StreamWriter(xmlFile, False)
                     strmWriter.Write("<?xml version=" & ControlChars.Quote & "1.0" & ControlChars.Quote & " encoding=" & ControlChars.Quote & "utf-8" & ControlChars.Quote & " ?><?xml-stylesheet type=" & ControlChars.Quote & "text/xsl" & ControlChars.Quote & " href=" & ControlChars.Quote & "Default.xsl" & ControlChars.Quote & " ?><Netcaddy></Netcaddy>")
@@ -473,7 +473,7 @@ Public Class NetcaddyOffline
     Private Sub getLatestBackups()
         If Not WorkOffline Then
             If Auto = True Or Primary = True Then
-                Dim dt As Date = CDate(System.DateTime.Now.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
+                Dim dt As Date = Date.Today
                 currentAction("Retrieving...")
                 For c As Integer = (-1 * futureDays) To futureDays
                     If golf Then
@@ -711,7 +711,7 @@ Public Class NetcaddyOffline
             End Select
 
 
-            fileStorage = Backups.TrimEnd("\") & "\" & thisType & "\" & formatStrDate(CDate(dt.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))) & ".xml"
+            fileStorage = Backups.TrimEnd("\") & "\" & thisType & "\" & formatStrDate(dt) & ".xml"
             strContents = getPage(xmlUrl, "")
             If strContents Is Nothing Then
                 WorkOffline = True
