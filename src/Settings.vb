@@ -131,7 +131,7 @@ Public Class Settings
         WriteRegItem("proxyPort", proxyPort.Text)
         WriteRegItem("IPVerify", CStr(CInt(chkEnableIPVerify.Checked)))
         ' This key holds the inverse of the IE box, stored as "True" or "False".
-        WriteRegItem("WebKitEnabled", CStr(Not CBool(chkUseIE.Checked)))
+        WriteRegItem("WebKitEnabled", CStr(Not chkUseIE.Checked))
         WriteRegItem("enableCustomExport", CStr(CInt(chkCustExpEnabled.Checked)))
         WriteRegItem("CustomExportFormat", txtCustExport.Text)
         WriteRegItem("CustomExportType", txtCustExportType.Text)
@@ -206,14 +206,14 @@ Public Class Settings
                 chkEnableIPVerify.Checked = CBool(ReadRegistry("IPVerify"))
             Catch
                 ' "-1" matches how a checked box is stored on save.
-                WriteRegItem("IPVerify", CStr(-1))
+                WriteRegItem("IPVerify", -1)
                 chkEnableIPVerify.Checked = True
             End Try
 
             Try
                 chkUseIE.Checked = Not CBool(ReadRegistry("WebKitEnabled"))
             Catch ex As Exception
-                WriteRegItem("WebKitEnabled", CStr(-1))
+                WriteRegItem("WebKitEnabled", -1)
             End Try
 
             'Try to load POS download settings
@@ -241,7 +241,7 @@ Public Class Settings
                 txtCustExportType.Text = ReadRegistry("CustomExportType")
 
             Catch ex As Exception
-                WriteRegDefault("enableCustomExport", CStr(0))
+                WriteRegDefault("enableCustomExport", 0)
                 WriteRegDefault("CustomExportFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
                 WriteRegDefault("CustomExportType", "")
                 ' The rerun reloads the controls from the values just written. It relies on every
@@ -296,14 +296,14 @@ Public Class Settings
             WriteRegDefault("golf", "0")
             WriteRegDefault("reservations", "0")
             WriteRegDefault("dining", "0")
-            WriteRegDefault("IPVerify", CStr(-1))
-            WriteRegDefault("Primary", CStr(-1))
-            WriteRegDefault("ReqLogin", CStr(0))
-            WriteRegDefault("enablePOSHeader", CStr(0))
+            WriteRegDefault("IPVerify", -1)
+            WriteRegDefault("Primary", -1)
+            WriteRegDefault("ReqLogin", 0)
+            WriteRegDefault("enablePOSHeader", 0)
             WriteRegDefault("POSHeaderFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBT##MM####DD##A.CLB")
-            WriteRegDefault("enablePOSDetail", CStr(0))
+            WriteRegDefault("enablePOSDetail", 0)
             WriteRegDefault("POSDetailFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyPOS\##RES_TYPE##\MBD##MM####DD##A.CLB")
-            WriteRegDefault("enableCustomExport", CStr(0))
+            WriteRegDefault("enableCustomExport", 0)
             WriteRegDefault("CustomExportFormat", IO.Directory.GetCurrentDirectory() & "\NetcaddyExport\##RES_TYPE##\##EXPORTTYPE##_##MM####DD##.TXT")
             WriteRegDefault("CustomExportType", "")
             InitializeApplicationSettings()
